@@ -1,0 +1,351 @@
+Option Compare Text
+
+Imports Mellaria.GARVEREN.GARVERENPluginNET
+Imports Mellaria.GARVEREN.GARVERENTypeLibNET
+Imports Mellaria.GARVEREN.GARVERENParamsTypeLib
+Imports Mellaria.GARVEREN.VB6Helper
+Imports Mellaria.GARVEREN.ServFunctions
+Imports Mellaria.GARVEREN.GARVERENCrypto
+Imports Mellaria.GARVEREN.UIStrings
+Imports Mellaria.GARVEREN.PriveRia.wsKrediidiHaldusImporter
+
+Public Class KHExp : Implements Mellaria.GARVEREN.GARVERENPluginNET.ISAFImportExportNET
+    Private mCallback As ISAFCallback
+    Private mProperties As ISAFParams
+    Private mGARVERENConnect As GARVERENTypeLibNET.ISAFConnect
+    Private mGARVERENObj As ISAFObject
+    Private mInvoicesNumber As Integer
+    Private mInvoicesTotal As Decimal
+    Private mRowCount As Integer
+    Private mErrText As String
+
+#Region "XML I/O stuff"
+
+    Private Sub Class_Initialize_Renamed()
+        mProperties = VB6Helper.VB6Helper.CreateParams()
+
+        GARVERENServFunctions.ParamsValue(mProperties, "NoFileDialog") = True
+
+    End Sub
+
+    Sub New()
+        MyBase.New()
+        Class_Initialize_Renamed()
+    End Sub
+
+    Private Sub Class_Terminate_Renamed()
+        mProperties = Nothing
+    End Sub
+
+    Private Function SetOptions(ByVal GARVERENObject As ISAFObject, ByVal Selection As Object) As Boolean _
+     Implements ISAFImportExportNET.SetOptions
+        SetOptions = True
+    End Function
+
+
+    Private WriteOnly Property Callback() As ISAFCallback _
+        Implements ISAFImportExportNET.Callback
+        Set(ByVal Value As ISAFCallback)
+            mCallback = Value
+        End Set
+    End Property
+
+    Private Property Properties() As ISAFParams _
+        Implements ISAFImportExportNET.Properties
+        Get
+            Properties = mProperties
+        End Get
+        Set(ByVal Value As ISAFParams)
+            mProperties = Value
+        End Set
+    End Property
+
+    Public Function ImportData(ByVal GARVERENConnect As ISAFConnect, ByVal FileName As String) As Object _
+        Implements ISAFImportExportNET.ImportData
+    End Function
+
+    Private Function ExportData(GARVERENObject As ISAFObject, ByVal Selection As Object, ByVal FileName As String) As Object _
+        Implements ISAFImportExportNET.ExportData
+
+        Dim res As Boolean
+
+        Dim KHub As wsKrediidiHaldusImporter.WsdlImporterCustomerType
+        Dim KHinv As wsKrediidiHaldusImporter.WsdlImporterInvoiceType
+        Dim SentContractors As HashSet(Of String)
+
+        Dim succ As Boolean
+        Dim errflag As Boolean
+        Dim rindex1 As Integer
+        Dim fgNewLogin As Boolean
+
+        Dim nowhObj As ISAFParams
+        Dim cont As ISAFObject
+        Dim bank As ISAFObject
+        Dim sDES56 As DES56
+
+        Dim UserName As String
+        Dim sPwd As String
+        Dim errockx As String
+        Dim URL As String
+        Dim HomeURL As String
+        Dim Xhr As clsSOAP
+
+        On Error GoTo errorhandler
+
+        mGARVERENConnect = GARVERENObject.GARVERENConnect
+
+        mGARVERENObj = GARVERENObject.Field("VPIMadeOutDoc")
+
+        URL = mGARVERENConnect.GetUserOption(0, "Export", "KrediidihaldusURL", "https://www.krediidihaldus.ee/importer/wsdl.php", False)
+
+        HomeURL = "https://www.krediidihaldus.ee/importer/"
+
+        'Kasutaja lugemine
+        UserName = CStr(mGARVERENConnect.GetUserOption(mGARVERENConnect.UserID, "Krediidihaldus", "UserName", "", False))
+
+        sPwd = CStr(mGARVERENConnect.GetUserOption(mGARVERENConnect.UserID, "Krediidihaldus", "Password", "", False))
+
+        If sPwd <> "" Then
+            sDES56 = New DES56("KEY_HERE")
+            sPwd = sDES56.Decrypt(sPwd)
+        End If
+        If UserName = "" Or sPwd = "" Then
+            fgNewLogin = True
+        End If
+
+        SentContractors = New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+
+        Globals_Renamed.mLogFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) & "\" & _
+            "KrediidihaldusExp.log"
+
+        mGARVERENObj.FirstRec()
+        succ = True
+        mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifySetTotal, "", CType(mGARVERENObj.Count + 1, Object))
+        mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifyInc, "", Nothing)
+
+        Do While Not (mGARVERENObj.EOF)
+            errflag = False
+
+            If Xhr Is Nothing Then
+                Xhr = New clsSOAP
+                Xhr.URL = URL
+                Xhr.NS = HomeURL
+            End If
+
+            If Not fgNewLogin And Not succ Then  'Krediidihaldus' login info exists
+                If Not mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifyInc, "", Nothing) Then
+                    GoTo errorText
+                End If
+            End If
+
+LoginsendIfReq:
+            If fgNewLogin Then 'try login info
+                If nowhObj Is Nothing Then
+                    nowhObj = mGARVERENConnect.Parent.newISAFParams()
+                End If
+                GARVERENServFunctions.ParamsValue(nowhObj, "GARVERENUser") = UserName
+                GARVERENServFunctions.ParamsValue(nowhObj, "password") = sPwd
+                GARVERENServFunctions.ParamsValue(nowhObj, "password", "password") = True
+
+                If Not mCallback.InputBox(1, nowhObj, GARVERENMsgBoxStyle.GARVERENMsgVBOKCancel, "") Then
+                    GoTo errorText
+                End If
+
+                UserName = CStr(GARVERENServFunctions.ParamsValue(nowhObj, "GARVERENUser"))
+                sPwd = CStr(GARVERENServFunctions.ParamsValue(nowhObj, "password"))
+
+                fgNewLogin = False
+
+            End If
+
+            'send customer first
+            If Not SentContractors.Contains(mGARVERENObj.Field("GRCompany.Code")) Then
+                KHub = New wsKrediidiHaldusImporter.WsdlImporterCustomerType
+                With KHub
+
+                    .username = UserName
+                    .password = sPwd
+                    .name = mGARVERENObj.Field("GRCompany.Name")
+                    .externalId = mGARVERENObj.Field("GRCompany.ID")
+                    .code = mGARVERENObj.Field("GRCompany.Code")
+                    .address = mGARVERENObj.Field("GRCompany.LocationAddr")
+                    .phone = mGARVERENObj.Field("GRCompany.Phone")
+                    .web = mGARVERENObj.Field("GRCompany.WWWAddr")
+                    .email = mGARVERENObj.Field("GRCompany.e_mail")
+
+                    cont = mGARVERENConnect.Parent.InitObject("select top 1 firstname+' '+surname+', '+phone as cont from grcompcontperson where idgrcompany=" & _
+                     CLng(mGARVERENObj.Field("idgrcompany")) & " and isdefault=1", "", "", "", GARVERENTypeLibNET.GARVERENRecordSetType.GARVERENRecordForwardOnly)
+                    If cont.EOF Then
+                        cont = mGARVERENConnect.Parent.InitObject("select top 1 firstname+' '+surname+', '+phone as cont from grcompcontperson where idgrcompany=" & _
+                         CLng(mGARVERENObj.Field("idgrcompany")) & " and ShowInReport=1", "", "", "", GARVERENTypeLibNET.GARVERENRecordSetType.GARVERENRecordForwardOnly)
+                    End If
+
+                    If Not cont.EOF Then
+                        .contactPerson = cont.Field("cont")
+                    End If
+                    cont = Nothing
+
+                    bank = mGARVERENConnect.Parent.InitObject("select top 1 bankaccno from grbankaccount where idgrcompany=" & _
+                     CLng(mGARVERENObj.Field("idgrcompany")) & " and isdefault=1", "", "", "", GARVERENTypeLibNET.GARVERENRecordSetType.GARVERENRecordForwardOnly)
+
+                    If bank.EOF Then
+                        bank = mGARVERENConnect.Parent.InitObject("select top 1 bankaccno from grbankaccount where idgrcompany=" & _
+                         CLng(mGARVERENObj.Field("idgrcompany")) & " and ShowInReport=1", "", "", "", GARVERENTypeLibNET.GARVERENRecordSetType.GARVERENRecordForwardOnly)
+                    End If
+
+                    If Not bank.EOF Then
+                        .bankAccount = bank.Field("bankaccno")
+                    End If
+                    bank = Nothing
+
+                    .referenceNo = mGARVERENObj.Field("GRCompany.Referenceno")
+
+                End With
+
+                If Not Xhr.SendData(eSendData.eCustomer, KHub, Nothing) Then
+
+                    If InStr(Xhr.mResult, "Password", CompareMethod.Text) > 0 Or InStr(Xhr.mResult, "Username", _
+                    CompareMethod.Text) > 0 Then
+
+                        mCallback.MsgBox(1, UIStrings.SStr(UIStrings.garverenStrings.str_ErrLoginPassword), GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
+                        fgNewLogin = True
+                        GoTo LoginsendIfReq
+                    Else
+                        mErrText = mErrText & vbCrLf & UIStrings.SStr(UIStrings.garverenStrings.str_ErrSOAPSendFailed) & _
+                         vbCrLf & "" & Xhr.mResult
+                    End If
+                Else
+                    SentContractors.Add(mGARVERENObj.Field("GRCompany.Code"))
+                    errflag = True
+                End If
+
+            End If
+
+            KHinv = New wsKrediidiHaldusImporter.WsdlImporterInvoiceType
+
+
+            With KHinv
+
+                .username = UserName
+                .password = sPwd
+
+                .customerExternalId = mGARVERENObj.Field("GRCompany.ID")
+
+                .externalId = mGARVERENObj.Field("GDocument.ID")
+                .invoiceNo = mGARVERENObj.Field("GDocument.SourceDocno")
+                .referenceNo = mGARVERENObj.Field("GDocument.referenceno")
+                .totalSum = mGARVERENObj.Field("Amount")
+
+
+                Select Case CStr(mGARVERENObj.Field("gdocument.grcurrency.code"))
+                    Case "EUR"
+                        rindex1 = 1
+                    Case "EEK"
+                        rindex1 = 2
+                    Case "LVL"
+                        rindex1 = 3
+                    Case "LTL"
+                        rindex1 = 4
+                    Case "USD"
+                        rindex1 = 5
+                    Case "SEK"
+                        rindex1 = 6
+                    Case "RUB"
+                        rindex1 = 7
+                    Case "GBP"
+                        rindex1 = 8
+                    Case Else
+                        rindex1 = 1
+                End Select
+
+                .currencyId = rindex1
+                .issued = CDate(mGARVERENObj.Field("DocDate"))
+                .deadline = mGARVERENObj.Field("PromptDate")
+                .balance = mGARVERENObj.Field("DueAmount")
+                .penalty = mGARVERENObj.Field("PAmount")
+                .balanceWithPenalty = mGARVERENObj.Field("DueTotalAmount")
+
+            End With
+
+            If Not Xhr.SendData(eSendData.eInvoice, Nothing, KHinv) Then
+
+                If InStr(Xhr.mResult, "Password", CompareMethod.Text) > 0 Or InStr(Xhr.mResult, "Username", _
+                CompareMethod.Text) > 0 Then
+
+                    mCallback.MsgBox(1, UIStrings.SStr(UIStrings.garverenStrings.str_ErrLoginPassword), GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
+                    fgNewLogin = True
+                    GoTo LoginsendIfReq
+                Else
+                    mErrText = mErrText & vbCrLf & UIStrings.SStr(UIStrings.garverenStrings.str_ErrSOAPSendFailed) & _
+                     vbCrLf & "" & Xhr.mResult
+                End If
+            Else
+                errflag = True
+            End If
+            mGARVERENObj.NextRec()
+            succ = False
+        Loop
+
+        sDES56 = Nothing
+        nowhObj = Nothing
+
+        If sDES56 Is Nothing Then
+            sDES56 = New DES56("KEY_HERE")
+        End If
+
+        sPwd = sDES56.Encrypt(sPwd)
+
+        mGARVERENConnect.SetUserOption(mGARVERENConnect.UserID, "Krediidihaldus", "UserName", UserName, True)
+        mGARVERENConnect.SetUserOption(mGARVERENConnect.UserID, "Krediidihaldus", "Password", sPwd, True)
+
+errorhandler:
+        errockx = Err.Description
+
+        On Error Resume Next
+
+        If mErrText = "" Then
+            If Not mCallback Is Nothing Then
+                mCallback.Notify(124, enuGARVERENNotifies.GARVERENNotifySetText, "", Nothing)
+
+                If Not res Then
+                    mCallback.MsgBox(124, UIStrings.SStr(UIStrings.garverenStrings.str_ExportOK), _
+                     GARVERENMsgBoxStyle.GARVERENMsgVBOKOnly, "", "", 0)
+                End If
+            End If
+        Else
+            mErrText = Replace(mErrText, vbCrLf, Chr(255), , , vbTextCompare)
+            mErrText = Replace(mErrText, vbLf, vbCrLf, , , vbTextCompare)
+            mErrText = Replace(mErrText, Chr(255), vbCrLf, , , vbTextCompare)
+
+            If Not mCallback Is Nothing Then
+                mCallback.Notify(124, enuGARVERENNotifies.GARVERENNotifySetText, " ", Nothing)
+                mCallback.MsgBox(124, mErrText + vbCrLf + errockx, GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
+                WriteLog(mErrText & If(errockx = "", "", vbCrLf & errockx), False)
+            End If
+        End If
+
+errorText:
+        On Error Resume Next
+
+        Err.Clear()
+
+
+        mGARVERENObj = Nothing
+        Xhr = Nothing
+
+    End Function
+
+    Public ReadOnly Property ImportFileMask() As String _
+        Implements ISAFImportExportNET.ImportFileMask
+        Get
+            ImportFileMask = ""
+        End Get
+    End Property
+
+#End Region
+
+    Public Property IsNETPlugin As Boolean _
+        Implements ISAFImportExportNET.IsNETPlugin
+    Public Property Mode As String _
+        Implements ISAFImportExportNET.Mode
+End Class
