@@ -11,7 +11,7 @@ Public Class DefaultPlugin
     Implements ISAFPluginNET
 
     Private Sub Class_Initialize_Renamed()
-        Call GARVERENServFunctionsNET.UIStrings.LoadGARVERENStrings()
+        Call UIStrings.LoadGARVERENStrings()
     End Sub
 
     Public Sub New()
