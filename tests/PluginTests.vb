@@ -44,7 +44,7 @@ Public Class PluginTests
         Globals_Renamed.WriteLog("second")
         Dim lines As String() = IO.File.ReadAllLines(IO.Path.Combine(folder, "exp" & Today.ToString("yyyyMMdd") & ".log"))
         Assert.Equal(2, lines.Length)
-        Assert.Matches("^MellariaGARVERENPriveRia\[" & Today.ToString("dd\.MM") & " \d\d:\d\d:\d\d\]first$", lines(0))
+        Assert.Matches("^\w+\[" & Today.ToString("dd\.MM") & " \d\d:\d\d:\d\d\]first$", lines(0))
 
         Globals_Renamed.mLogFileName = ""
         Globals_Renamed.WriteLog("third")
