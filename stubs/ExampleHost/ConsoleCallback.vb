@@ -35,10 +35,11 @@ Public Class ConsoleCallback
 
     ''' <summary>Asks for each entry in turn; an empty first entry (the user name) or the end of input cancels.</summary>
     Public Function InputBox(ID As Integer, Params As ISAFParams, Style As GARVERENMsgBoxStyle, Title As String) As Boolean Implements ISAFCallback.InputBox
-        For Each name As String In Params.Names.ToList()
+        Dim names As List(Of String) = Params.Names.ToList()
+        For Each name As String In names
             mOutput.Write(name & ": ")
             Dim answer As String = mInput.ReadLine()
-            If answer Is Nothing OrElse (answer = "" AndAlso name = Params.Names.First()) Then Return False
+            If answer Is Nothing OrElse (answer = "" AndAlso name = names(0)) Then Return False
             Params.Value(name) = answer
         Next
         Return True

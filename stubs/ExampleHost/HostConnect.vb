@@ -26,14 +26,18 @@ Public Class HostConnect
 
     Public Function GetUserOption(UserID As Integer, Section As String, Key As String, DefaultValue As Object, Flag As Boolean) As Object Implements ISAFConnect.GetUserOption
         Dim value As String = Nothing
-        Return If(ReadSettings().TryGetValue(UserID & "/" & Section & "/" & Key, value), value, DefaultValue)
+        Return If(ReadSettings().TryGetValue(OptionName(UserID, Section, Key), value), value, DefaultValue)
     End Function
 
     Public Sub SetUserOption(UserID As Integer, Section As String, Key As String, Value As Object, Flag As Boolean) Implements ISAFConnect.SetUserOption
         Dim settings As Dictionary(Of String, String) = ReadSettings()
-        settings(UserID & "/" & Section & "/" & Key) = CStr(Value)
+        settings(OptionName(UserID, Section, Key)) = CStr(Value)
         File.WriteAllLines(mSettingsFile, settings.Select(Function(setting) setting.Key & "=" & setting.Value))
     End Sub
+
+    Private Shared Function OptionName(UserID As Integer, Section As String, Key As String) As String
+        Return UserID & "/" & Section & "/" & Key
+    End Function
 
     ''' <summary>The settings file: a line "user/section/key=value" an option.</summary>
     Private Function ReadSettings() As Dictionary(Of String, String)
