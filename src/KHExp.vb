@@ -303,7 +303,7 @@ errorhandler:
 
         On Error Resume Next
 
-        If mErrText = "" Then
+        If mErrText = "" And errockx = "" Then
             If Not mCallback Is Nothing Then
                 mCallback.Notify(124, enuGARVERENNotifies.GARVERENNotifySetText, "", Nothing)
 

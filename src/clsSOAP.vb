@@ -31,7 +31,7 @@ Class clsSOAP
             bRet = svc.sendInvoice(invoiceData)
         End If
 
-        svc.Close()
+        If Err.Number = 0 Then svc.Close() Else svc.Abort()
 
         ' An unknown DataType also leaves bRet False.
         If bRet = False Then

@@ -35,9 +35,9 @@ Public Class ExportTests
     End Function
 
     ''' <summary>Runs the example host with the lines typed at its input box; gives what it showed.</summary>
-    Private Function Export(typed As String) As String
+    Private Function Export(typed As String, Optional dataFile As String = "invoices.xml") As String
         Dim shown As New StringWriter
-        Program.Run(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "invoices.xml"), mSettingsFile, "eng", New StringReader(typed), shown)
+        Program.Run(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, dataFile), mSettingsFile, "eng", New StringReader(typed), shown)
         Return shown.ToString()
     End Function
 
@@ -93,5 +93,18 @@ Public Class ExportTests
         ' Each of the three invoices and the customers sent with them fail, and all go into one message.
         Assert.Equal(6, Regex.Matches(shown, "Sending data to Krediidihaldus failed").Count)
         Assert.Equal(6, Regex.Matches(File.ReadAllText(log).Substring(logged), "Sending data to Krediidihaldus failed").Count)
+    End Sub
+
+    <Fact>
+    Public Sub ErrorInTheDataIsShownAsAFailure()
+        SaveLogin("demo", "secret")
+        Dim dataFile As String = Path.GetTempFileName()
+        File.WriteAllText(dataFile, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "invoices.xml")).Replace("<DocDate>2026-11-05T00:00:00</DocDate>", ""))
+        Dim shown As String = Export("", dataFile)
+        File.Delete(dataFile)
+
+        Assert.DoesNotContain("Data successfully sent", shown)
+        Assert.Contains("'DBNull'", shown)
+        Assert.Single(mService.Invoices)
     End Sub
 End Class
