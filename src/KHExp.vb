@@ -69,26 +69,26 @@ Public Class KHExp : Implements Mellaria.GARVEREN.GARVERENPluginNET.ISAFImportEx
 
         Dim res As Boolean
 
-        Dim KHub As wsKrediidiHaldusImporter.WsdlImporterCustomerType
+        Dim KHcust As wsKrediidiHaldusImporter.WsdlImporterCustomerType
         Dim KHinv As wsKrediidiHaldusImporter.WsdlImporterInvoiceType
         Dim SentContractors As HashSet(Of String)
 
-        Dim succ As Boolean
-        Dim errflag As Boolean
-        Dim rindex1 As Integer
+        Dim fgFirstRow As Boolean
+        Dim fgSent As Boolean
+        Dim currencyId As Integer
         Dim fgNewLogin As Boolean
 
-        Dim nowhObj As ISAFParams
+        Dim loginParams As ISAFParams
         Dim cont As ISAFObject
         Dim bank As ISAFObject
         Dim sDES56 As DES56
 
         Dim UserName As String
         Dim sPwd As String
-        Dim errockx As String
+        Dim errDescription As String
         Dim URL As String
         Dim HomeURL As String
-        Dim Xhr As clsSOAP
+        Dim Soap As clsSOAP
 
         On Error GoTo errorhandler
 
@@ -119,20 +119,20 @@ Public Class KHExp : Implements Mellaria.GARVEREN.GARVERENPluginNET.ISAFImportEx
             "KrediidihaldusExp.log"
 
         mGARVERENObj.FirstRec()
-        succ = True
+        fgFirstRow = True
         mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifySetTotal, "", CType(mGARVERENObj.Count + 1, Object))
         mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifyInc, "", Nothing)
 
         Do While Not (mGARVERENObj.EOF)
-            errflag = False
+            fgSent = False
 
-            If Xhr Is Nothing Then
-                Xhr = New clsSOAP
-                Xhr.URL = URL
-                Xhr.NS = HomeURL
+            If Soap Is Nothing Then
+                Soap = New clsSOAP
+                Soap.URL = URL
+                Soap.NS = HomeURL
             End If
 
-            If Not fgNewLogin And Not succ Then  'Krediidihaldus' login info exists
+            If Not fgNewLogin And Not fgFirstRow Then  'Krediidihaldus' login info exists
                 If Not mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifyInc, "", Nothing) Then
                     GoTo errorText
                 End If
@@ -140,19 +140,19 @@ Public Class KHExp : Implements Mellaria.GARVEREN.GARVERENPluginNET.ISAFImportEx
 
 LoginsendIfReq:
             If fgNewLogin Then 'try login info
-                If nowhObj Is Nothing Then
-                    nowhObj = mGARVERENConnect.Parent.newISAFParams()
+                If loginParams Is Nothing Then
+                    loginParams = mGARVERENConnect.Parent.newISAFParams()
                 End If
-                GARVERENServFunctions.ParamsValue(nowhObj, "GARVERENUser") = UserName
-                GARVERENServFunctions.ParamsValue(nowhObj, "password") = sPwd
-                GARVERENServFunctions.ParamsValue(nowhObj, "password", "password") = True
+                GARVERENServFunctions.ParamsValue(loginParams, "GARVERENUser") = UserName
+                GARVERENServFunctions.ParamsValue(loginParams, "password") = sPwd
+                GARVERENServFunctions.ParamsValue(loginParams, "password", "password") = True
 
-                If Not mCallback.InputBox(1, nowhObj, GARVERENMsgBoxStyle.GARVERENMsgVBOKCancel, "") Then
+                If Not mCallback.InputBox(1, loginParams, GARVERENMsgBoxStyle.GARVERENMsgVBOKCancel, "") Then
                     GoTo errorText
                 End If
 
-                UserName = CStr(GARVERENServFunctions.ParamsValue(nowhObj, "GARVERENUser"))
-                sPwd = CStr(GARVERENServFunctions.ParamsValue(nowhObj, "password"))
+                UserName = CStr(GARVERENServFunctions.ParamsValue(loginParams, "GARVERENUser"))
+                sPwd = CStr(GARVERENServFunctions.ParamsValue(loginParams, "password"))
 
                 fgNewLogin = False
 
@@ -160,8 +160,8 @@ LoginsendIfReq:
 
             'send customer first
             If Not SentContractors.Contains(mGARVERENObj.Field("GRCompany.Code")) Then
-                KHub = New wsKrediidiHaldusImporter.WsdlImporterCustomerType
-                With KHub
+                KHcust = New wsKrediidiHaldusImporter.WsdlImporterCustomerType
+                With KHcust
 
                     .username = UserName
                     .password = sPwd
@@ -202,9 +202,9 @@ LoginsendIfReq:
 
                 End With
 
-                If Not Xhr.SendData(eSendData.eCustomer, KHub, Nothing) Then
+                If Not Soap.SendData(eSendData.eCustomer, KHcust, Nothing) Then
 
-                    If InStr(Xhr.mResult, "Password", CompareMethod.Text) > 0 Or InStr(Xhr.mResult, "Username", _
+                    If InStr(Soap.mResult, "Password", CompareMethod.Text) > 0 Or InStr(Soap.mResult, "Username", _
                     CompareMethod.Text) > 0 Then
 
                         mCallback.MsgBox(1, UIStrings.SStr(UIStrings.garverenStrings.str_ErrLoginPassword), GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
@@ -212,11 +212,11 @@ LoginsendIfReq:
                         GoTo LoginsendIfReq
                     Else
                         mErrText = mErrText & vbCrLf & UIStrings.SStr(UIStrings.garverenStrings.str_ErrSOAPSendFailed) & _
-                         vbCrLf & "" & Xhr.mResult
+                         vbCrLf & "" & Soap.mResult
                     End If
                 Else
                     SentContractors.Add(mGARVERENObj.Field("GRCompany.Code"))
-                    errflag = True
+                    fgSent = True
                 End If
 
             End If
@@ -239,26 +239,26 @@ LoginsendIfReq:
 
                 Select Case CStr(mGARVERENObj.Field("gdocument.grcurrency.code"))
                     Case "EUR"
-                        rindex1 = 1
+                        currencyId = 1
                     Case "EEK"
-                        rindex1 = 2
+                        currencyId = 2
                     Case "LVL"
-                        rindex1 = 3
+                        currencyId = 3
                     Case "LTL"
-                        rindex1 = 4
+                        currencyId = 4
                     Case "USD"
-                        rindex1 = 5
+                        currencyId = 5
                     Case "SEK"
-                        rindex1 = 6
+                        currencyId = 6
                     Case "RUB"
-                        rindex1 = 7
+                        currencyId = 7
                     Case "GBP"
-                        rindex1 = 8
+                        currencyId = 8
                     Case Else
-                        rindex1 = 1
+                        currencyId = 1
                 End Select
 
-                .currencyId = rindex1
+                .currencyId = currencyId
                 .issued = CDate(mGARVERENObj.Field("DocDate"))
                 .deadline = mGARVERENObj.Field("PromptDate")
                 .balance = mGARVERENObj.Field("DueAmount")
@@ -267,9 +267,9 @@ LoginsendIfReq:
 
             End With
 
-            If Not Xhr.SendData(eSendData.eInvoice, Nothing, KHinv) Then
+            If Not Soap.SendData(eSendData.eInvoice, Nothing, KHinv) Then
 
-                If InStr(Xhr.mResult, "Password", CompareMethod.Text) > 0 Or InStr(Xhr.mResult, "Username", _
+                If InStr(Soap.mResult, "Password", CompareMethod.Text) > 0 Or InStr(Soap.mResult, "Username", _
                 CompareMethod.Text) > 0 Then
 
                     mCallback.MsgBox(1, UIStrings.SStr(UIStrings.garverenStrings.str_ErrLoginPassword), GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
@@ -277,17 +277,17 @@ LoginsendIfReq:
                     GoTo LoginsendIfReq
                 Else
                     mErrText = mErrText & vbCrLf & UIStrings.SStr(UIStrings.garverenStrings.str_ErrSOAPSendFailed) & _
-                     vbCrLf & "" & Xhr.mResult
+                     vbCrLf & "" & Soap.mResult
                 End If
             Else
-                errflag = True
+                fgSent = True
             End If
             mGARVERENObj.NextRec()
-            succ = False
+            fgFirstRow = False
         Loop
 
         sDES56 = Nothing
-        nowhObj = Nothing
+        loginParams = Nothing
 
         If sDES56 Is Nothing Then
             sDES56 = New DES56("KEY_HERE")
@@ -299,11 +299,11 @@ LoginsendIfReq:
         mGARVERENConnect.SetUserOption(mGARVERENConnect.UserID, "Krediidihaldus", "Password", sPwd, True)
 
 errorhandler:
-        errockx = Err.Description
+        errDescription = Err.Description
 
         On Error Resume Next
 
-        If mErrText = "" And errockx = "" Then
+        If mErrText = "" And errDescription = "" Then
             If Not mCallback Is Nothing Then
                 mCallback.Notify(124, enuGARVERENNotifies.GARVERENNotifySetText, "", Nothing)
 
@@ -319,8 +319,8 @@ errorhandler:
 
             If Not mCallback Is Nothing Then
                 mCallback.Notify(124, enuGARVERENNotifies.GARVERENNotifySetText, " ", Nothing)
-                mCallback.MsgBox(124, mErrText + vbCrLf + errockx, GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
-                WriteLog(mErrText & If(errockx = "", "", vbCrLf & errockx), False)
+                mCallback.MsgBox(124, mErrText + vbCrLf + errDescription, GARVERENMsgBoxStyle.GARVERENMsgVBExclamation, "", "", 0)
+                WriteLog(mErrText & If(errDescription = "", "", vbCrLf & errDescription), False)
             End If
         End If
 
@@ -331,7 +331,7 @@ errorText:
 
 
         mGARVERENObj = Nothing
-        Xhr = Nothing
+        Soap = Nothing
 
     End Function
 
