@@ -120,7 +120,7 @@ Public Class KHExp : Implements Mellaria.GARVEREN.GARVERENPluginNET.ISAFImportEx
 
         mGARVERENObj.FirstRec()
         fgFirstRow = True
-        mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifySetTotal, "", CType(mGARVERENObj.Count + 1, Object))
+        mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifySetTotal, "", mGARVERENObj.Count + 1)
         mCallback.Notify(1, enuGARVERENNotifies.GARVERENNotifyInc, "", Nothing)
 
         Do While Not (mGARVERENObj.EOF)
@@ -212,7 +212,7 @@ LoginsendIfReq:
                         GoTo LoginsendIfReq
                     Else
                         mErrText = mErrText & vbCrLf & UIStrings.SStr(UIStrings.garverenStrings.str_ErrSOAPSendFailed) & _
-                         vbCrLf & "" & Soap.mResult
+                         vbCrLf & Soap.mResult
                     End If
                 Else
                     SentContractors.Add(mGARVERENObj.Field("GRCompany.Code"))
@@ -277,7 +277,7 @@ LoginsendIfReq:
                     GoTo LoginsendIfReq
                 Else
                     mErrText = mErrText & vbCrLf & UIStrings.SStr(UIStrings.garverenStrings.str_ErrSOAPSendFailed) & _
-                     vbCrLf & "" & Soap.mResult
+                     vbCrLf & Soap.mResult
                 End If
             Else
                 fgSent = True
